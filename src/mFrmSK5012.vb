@@ -626,6 +626,8 @@ Public Class mFrmSK5012
             ' The range form is the real screen. This form is disabled and tiny, and closing it
             ' when the dialog returns ends Application.Run.
             .ShowDialog()
+            ' Mono ignores Close on a disabled form, so the host is enabled just before it closes.
+            Me.Enabled = True
             Me.Close()
 
         End With

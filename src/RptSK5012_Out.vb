@@ -861,6 +861,7 @@ Public Class RptSK5012_Out
             Fields("F_NM_KEI").Value = "[店舗計]"
             Fields("H_TENPO_CD").Value = ""
             Fields("H_TENPO_NM").Value = "店舗合計"
+            Fields("TENPO_NM").Value = "店舗合計"
         Else
             '-----------------------------------------------------------------
             Fields("F_NM").Value = "店舗："

@@ -94,8 +94,36 @@ Namespace clsBUMON
         ''' </summary>
         Public Function FncBUMON_DT_Get_Print_Sub(ByVal dtbMain As DataTable, ByVal blnTenpo As Boolean, ByVal blnAllTenpo As Boolean,
                                                   ByVal blnGrup As Boolean, ByVal str店舗 As String, ByVal str部門 As String) As Boolean
-            Throw New NotImplementedException()
+            Dim dtb As New DataTable
+            Dim cmd As New OracleCommand("SELECT A.grup AS ""GRUP"", A.cd AS ""TENPO"", B.bunri AS ""BUNRI"", B.cd AS ""BUMON""" &
+                                         " FROM tenpo A, bumon B WHERE A.kaisya = :k AND B.kaisya = :k" & str店舗 & str部門 &
+                                         " ORDER BY A.cd, B.cd", mcnnMate)
+            cmd.AddParameter("k", mintKaisya)
+            fncTable_Get(cmd, dtb)
+
+            For Each row As DataRow In dtb.Rows
+                If blnTenpo Then subZero_Row_Add(dtbMain, row("GRUP"), row("TENPO"), row("BUNRI"), row("BUMON"))
+                If blnGrup Then subZero_Row_Add(dtbMain, row("GRUP"), 99999, row("BUNRI"), row("BUMON"))
+                If blnAllTenpo Then subZero_Row_Add(dtbMain, 999, 99999, row("BUNRI"), row("BUMON"))
+            Next
+            Return True
         End Function
+
+        ''' <summary>
+        ''' Adds a row with this key and every other column at its default, unless the key is
+        ''' already there.
+        ''' </summary>
+        Private Sub subZero_Row_Add(ByVal dtbMain As DataTable, ByVal objGrup As Object, ByVal objTenpo As Object,
+                                    ByVal objBunri As Object, ByVal objBumon As Object)
+            Dim objKey() As Object = {objGrup, objTenpo, objBunri, objBumon}
+            If dtbMain.Rows.Find(objKey) IsNot Nothing Then Exit Sub
+            Dim rowIns As DataRow = dtbMain.NewRow
+            rowIns("GRUP") = objGrup
+            rowIns("TENPO") = objTenpo
+            rowIns("BUNRI") = objBunri
+            rowIns("BUMON") = objBumon
+            dtbMain.Rows.Add(rowIns)
+        End Sub
     End Class
 End Namespace
 

@@ -133,15 +133,91 @@ Namespace clsCommDB
         ''' Asks for the output file. Status 0 chosen, 1 cancelled, 2 exists and can't be replaced,
         ''' 3 the wrong extension.
         ''' </summary>
+        ''' <remarks>
+        ''' A relative mstrCSV_Write_Path is taken under mstrPATH. Sets mstrCSV_Write_File_Name (the
+        ''' full path chosen, "" on cancel), mstrCSV_Write_Path (the folder chosen) and
+        ''' mintCSV_Write_Status.
+        ''' </remarks>
         Public Sub pfcCSV_Write_Main()
-            Throw New NotImplementedException()
+            Dim strFolder As String = If(mstrCSV_Write_Path, "")
+            Dim strFile As String
+
+            If Not System.IO.Path.IsPathRooted(strFolder) Then
+                strFolder = System.IO.Path.Combine(mstrPATH, strFolder)
+            End If
+
+            If mstrTest_File_Name IsNot Nothing Then
+                strFile = If(mstrTest_File_Name = "", "", System.IO.Path.Combine(strFolder, mstrTest_File_Name))
+            Else
+                Using dlg As New SaveFileDialog
+                    dlg.Title = mstrCSV_Write_Title
+                    dlg.InitialDirectory = strFolder
+                    dlg.FileName = mstrCSV_Write_Name
+                    dlg.Filter = mstrCSV_Write_Filter
+                    dlg.OverwritePrompt = True
+                    strFile = If(dlg.ShowDialog() = DialogResult.OK, dlg.FileName, "")
+                End Using
+            End If
+
+            mstrCSV_Write_File_Name = strFile
+            If strFile = "" Then
+                mintCSV_Write_Status = 1
+                Exit Sub
+            End If
+            mstrCSV_Write_Path = System.IO.Path.GetDirectoryName(strFile)
+
+            If String.Compare(System.IO.Path.GetExtension(strFile), mstrCSV_Write_Filter_Chk, StringComparison.OrdinalIgnoreCase) <> 0 Then
+                mintCSV_Write_Status = 3
+            ElseIf System.IO.File.Exists(strFile) AndAlso Not fncFile_Replaceable(strFile) Then
+                mintCSV_Write_Status = 2
+            Else
+                mintCSV_Write_Status = 0
+            End If
         End Sub
+
+        ''' <summary>
+        ''' Answers pfcCSV_Write_Main's dialog in its place: when not Nothing the dialog is not
+        ''' shown and this name is the answer (a name without a folder is taken in the dialog's
+        ''' starting folder; "" means cancel). Only tests set it.
+        ''' </summary>
+        Public Shared mstrTest_File_Name As String
+
+        ''' <summary>
+        ''' False when the existing file is read-only or can't be opened for writing.
+        ''' </summary>
+        Private Function fncFile_Replaceable(ByVal strFile As String) As Boolean
+            If (System.IO.File.GetAttributes(strFile) And System.IO.FileAttributes.ReadOnly) <> 0 Then Return False
+            Try
+                Using fs As New System.IO.FileStream(strFile, System.IO.FileMode.Open, System.IO.FileAccess.Write)
+                End Using
+                Return True
+            Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                Return False
+            End Try
+        End Function
 
         ''' <summary>
         ''' Writes a line to the chosen file in Shift_JIS: False starts the file, True adds to it.
         ''' </summary>
+        ''' <remarks>
+        ''' The text is followed by CRLF unless it already ends with a line break, which is written
+        ''' as CRLF. False on an IO error.
+        ''' </remarks>
         Public Function pfcCSV_Write_Item(ByVal strPGMID As String, ByVal blnAppend As Boolean, ByVal strText As String) As Boolean
-            Throw New NotImplementedException()
+            Dim strLine As String = If(strText, "")
+            If strLine.EndsWith(vbCrLf) Then
+                strLine = strLine.Substring(0, strLine.Length - 2)
+            ElseIf strLine.EndsWith(vbLf) OrElse strLine.EndsWith(vbCr) Then
+                strLine = strLine.Substring(0, strLine.Length - 1)
+            End If
+            Try
+                Using sWriter As New System.IO.StreamWriter(mstrCSV_Write_File_Name, blnAppend, Shift_JIS)
+                    sWriter.Write(strLine & vbCrLf)
+                End Using
+                Return True
+            Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                Return False
+            End Try
         End Function
 
     End Class

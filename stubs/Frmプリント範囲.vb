@@ -437,7 +437,7 @@ Namespace Frmプリント範囲
 
         Public Sub mcntHP_Disp()
             lblTitle.Text = mcntHP_NAME(0)
-            lblInfo.Text = String.Join(" ", mcntHP_NAME, 1, 11)
+            lblInfo.Text = String.Join(" ", mcntHP_NAME.Skip(1).Where(Function(str) str <> ""))
         End Sub
     End Class
 

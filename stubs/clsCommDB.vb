@@ -144,6 +144,7 @@ Namespace clsCommDB
 
             If Not System.IO.Path.IsPathRooted(strFolder) Then
                 strFolder = System.IO.Path.Combine(mstrPATH, strFolder)
+                System.IO.Directory.CreateDirectory(strFolder)
             End If
 
             If mstrTest_File_Name IsNot Nothing Then

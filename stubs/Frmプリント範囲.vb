@@ -448,7 +448,7 @@ Namespace Frmプリント範囲
         Inherits System.Windows.Forms.Form
 
         Public ReadOnly lstSEL As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True}
-        Public ReadOnly btnOK As New Button With {.Text = "OK", .Dock = DockStyle.Bottom}
+        Public ReadOnly btnOK As New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
         Protected mintCd() As Integer = {}
 
         ''' <summary>
@@ -465,10 +465,7 @@ Namespace Frmプリント範囲
             ClientSize = New Size(320, 400)
             StartPosition = FormStartPosition.CenterParent
             Controls.AddRange(New Control() {lstSEL, btnOK})
-            AddHandler btnOK.Click, Sub()
-                                        subSEL_Set()
-                                        Hide()
-                                    End Sub
+            AddHandler btnOK.Click, Sub() subSEL_Set()
         End Sub
 
         Public Sub subLoad(ByVal cnn As OracleConnection, ByVal intKaisya As Integer)

@@ -121,19 +121,23 @@ Public Class CsvTests
     End Sub
 
     <Fact>
-    Public Sub F8_cancelled_in_the_file_dialog_shows_message_21_and_writes_nothing()
+    Public Sub F8_writes_nothing_when_the_file_dialog_is_cancelled_or_given_another_extension()
         If RunInChild() Then Return
         subRows()
         IO.File.Delete(mstrCsv)
-        clsCommDB.mclsCommDB.mstrTest_File_Name = ""
-        Dim strMsg As String = Nothing
+        Dim strCancel As String = Nothing, strTxt As String = Nothing
         Start(Sub(frm)
                   subRange(frm, 101)
+                  clsCommDB.mclsCommDB.mstrTest_File_Name = ""
                   Press(frm, 8)
-                  strMsg = frm.CntFP.lblMsg.Text
+                  strCancel = frm.CntFP.lblMsg.Text
+                  clsCommDB.mclsCommDB.mstrTest_File_Name = "test.txt"
+                  Press(frm, 8)
+                  strTxt = frm.CntFP.lblMsg.Text
               End Sub)
-        Assert.Equal("キャンセルされました。", strMsg)
-        Assert.False(IO.File.Exists(mstrCsv))
+        Assert.Equal("キャンセルされました。", strCancel)
+        Assert.Equal("ファイル名が正しくないか、書き込めません。", strTxt)
+        Assert.Empty(IO.Directory.GetFiles(IO.Path.GetDirectoryName(mstrCsv), "test.*"))
     End Sub
 
 End Class

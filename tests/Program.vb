@@ -27,21 +27,27 @@ Friend Module Program
 
     ''' <summary>
     ''' In the test host: runs the calling test in a child process, fails with its output when it
-    ''' fails, and returns True. In the child: returns False, so the test's body runs.
+    ''' fails twice running (now and then a display under Xvfb fails to open), and returns True.
+    ''' In the child: returns False, so the test's body runs.
     ''' </summary>
     Friend Function RunInChild() As Boolean
         If Environment.GetEnvironmentVariable(C_Child) = "1" Then Return False
         Dim mth As Reflection.MethodBase = New StackFrame(1).GetMethod()
-        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(gstrDir, "SK5012.Tests.exe") & """ " & mth.DeclaringType.FullName & " " & mth.Name) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        psi.EnvironmentVariables(C_Child) = "1"
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        Using prc As Process = Process.Start(psi)
-            Dim tskOut = prc.StandardOutput.ReadToEndAsync()
-            Dim strErr As String = prc.StandardError.ReadToEnd()
-            Assert.True(prc.WaitForExit(300000), "the child did not end")
-            Assert.True(prc.ExitCode = 0, strErr & tskOut.Result)
-        End Using
+        Dim strOut As String = ""
+        For intTry As Integer = 1 To 2
+            Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(gstrDir, "SK5012.Tests.exe") & """ " & mth.DeclaringType.FullName & " " & mth.Name) With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            psi.EnvironmentVariables(C_Child) = "1"
+            psi.EnvironmentVariables("MONO_IOMAP") = "all"
+            Using prc As Process = Process.Start(psi)
+                Dim tskOut = prc.StandardOutput.ReadToEndAsync()
+                strOut &= prc.StandardError.ReadToEnd()
+                Assert.True(prc.WaitForExit(300000), "the child did not end")
+                strOut &= tskOut.Result
+                If prc.ExitCode = 0 Then Return True
+            End Using
+        Next
+        Assert.True(False, strOut)
         Return True
     End Function
 

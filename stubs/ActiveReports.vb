@@ -53,7 +53,10 @@ Namespace DataDynamics.ActiveReports
         End Property
     End Class
 
-    Public Class Label
+    ''' <summary>
+    ''' A control that shows a text: Label and TextBox.
+    ''' </summary>
+    Public MustInherit Class TextControl
         Inherits ReportControl
         Public Property Text As String = ""
 
@@ -67,18 +70,12 @@ Namespace DataDynamics.ActiveReports
         End Property
     End Class
 
-    Public Class TextBox
-        Inherits ReportControl
-        Public Property Text As String = ""
+    Public Class Label
+        Inherits TextControl
+    End Class
 
-        Friend Overrides Property BoundText As String
-            Get
-                Return Text
-            End Get
-            Set(value As String)
-                Text = value
-            End Set
-        End Property
+    Public Class TextBox
+        Inherits TextControl
     End Class
 
     ''' <summary>

@@ -50,11 +50,14 @@ Public Class CsvTests
         frm.btn選択(intItem).PerformClick()
     End Sub
 
-    Private Function fncF8() As String()
+    ''' <summary>
+    ''' F8 with the given stores ticked; the CSV's lines.
+    ''' </summary>
+    Private Function fncF8(ParamArray intStore() As Integer) As String()
         IO.File.Delete(mstrCsv)
         clsCommDB.mclsCommDB.mstrTest_File_Name = "test.csv"
         Start(Sub(frm)
-                  subRange(frm, 101, 102, 201)
+                  subRange(frm, intStore)
                   Press(frm, 8)
               End Sub)
         Return IO.File.ReadAllLines(mstrCsv, Text.Encoding.GetEncoding("Shift_JIS"))
@@ -64,7 +67,7 @@ Public Class CsvTests
     Public Sub F8_writes_the_totals_of_every_store_division_and_all_stores()
         If RunInChild() Then Return
         subRows()
-        Dim strLine() As String = fncF8()
+        Dim strLine() As String = fncF8(101, 102, 201)
         Dim strK1 As String = "2026年01月01日～2026年01月31日＿"
         Assert.Equal(20, strLine.Length)
         Assert.Equal("ｱｲﾃﾑ別投入期間別在庫集計(SK5012)", strLine(0))
@@ -87,13 +90,7 @@ Public Class CsvTests
     Public Sub F8_takes_only_the_stores_ticked_in_the_list()
         If RunInChild() Then Return
         subRows()
-        IO.File.Delete(mstrCsv)
-        clsCommDB.mclsCommDB.mstrTest_File_Name = "test.csv"
-        Start(Sub(frm)
-                  subRange(frm, 102)
-                  Press(frm, 8)
-              End Sub)
-        Dim strLine() As String = IO.File.ReadAllLines(mstrCsv, Text.Encoding.GetEncoding("Shift_JIS"))
+        Dim strLine() As String = fncF8(102)
         Assert.Equal({"102", "102", "102", "1", "1", "1", "", "", ""}, strLine.Skip(2).Select(Function(str) Split(str, ",")(0)))
         Assert.Equal(",店舗合計,紳士服,0,0,0,0.00,0.00,0.00,5000,3000,1000,100.00,100.00,100.00,0,0,0,0.00,0.00,0.00,0,0,0,0.00,0.00,0.00,", strLine(9))
     End Sub

@@ -27,7 +27,8 @@ Friend Module Program
 
     ''' <summary>
     ''' In the test host: runs the calling test in a child process, fails with its output when it
-    ''' fails twice running (now and then a display under Xvfb fails to open), and returns True.
+    ''' fails or writes to its error output twice running (now and then a display under Xvfb fails
+    ''' to open), and returns True.
     ''' In the child: returns False, so the test's body runs.
     ''' </summary>
     Friend Function RunInChild() As Boolean
@@ -41,10 +42,10 @@ Friend Module Program
             psi.EnvironmentVariables("MONO_IOMAP") = "all"
             Using prc As Process = Process.Start(psi)
                 Dim tskOut = prc.StandardOutput.ReadToEndAsync()
-                strOut &= prc.StandardError.ReadToEnd()
+                Dim strErr As String = prc.StandardError.ReadToEnd()
                 Assert.True(prc.WaitForExit(300000), "the child did not end")
-                strOut &= tskOut.Result
-                If prc.ExitCode = 0 Then Return True
+                strOut &= strErr & tskOut.Result
+                If prc.ExitCode = 0 AndAlso strErr = "" Then Return True
             End Using
         Next
         Assert.True(False, strOut)

@@ -453,6 +453,8 @@ Public Class mFrmSK5012
 
         'XML 項目定義ファイルを読み込む
         Call subXml_画面定義_Read()
+        ' A definition file that can't be read closes the form, and FormClosed has then cleared the masters.
+        If Me.IsDisposed Then Exit Sub
 
         gobjSystm.subシステム_Clear_All()
         ' The company must be set before fncシステム_get. The 期首 and 締日 values read after it feed the
@@ -479,6 +481,8 @@ Public Class mFrmSK5012
     Private Sub FrmSK5012_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
 
         Dim intI As Integer
+        ' Mono raises Shown even on a form closed in Load, which the .NET Framework never shows.
+        If Me.IsDisposed Then Exit Sub
 
         With gFrmプリント範囲
 
@@ -706,6 +710,8 @@ Public Class mFrmSK5012
                     End If
                 End With
                 sReader.Close()
+                ' Mono ignores Close on a disabled form, so the host is enabled just before it closes.
+                Me.Enabled = True
                 Me.Close()
             End Try
         Else

@@ -38,6 +38,22 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Unreadable_definition_file_shows_message_90_and_ends_without_the_range_screen()
+        If RunInChild() Then Return
+        IO.File.WriteAllText(mstrDefFile, "<broken")
+        Dim fncMsg As Func(Of String) = WhenMsgBox()
+        Dim blnShown As Boolean = False
+        ' Mono writes an exception that a Load handler throws to the standard output and goes on.
+        Dim swOut As New IO.StringWriter
+        Console.SetOut(swOut)
+        Start(Sub(frm) blnShown = True)
+        IO.File.Delete(mstrDefFile)
+        Assert.Equal("画面定義ファイルを読み込めませんでした。", fncMsg())
+        Assert.False(blnShown)
+        Assert.DoesNotContain("Exception", swOut.ToString())
+    End Sub
+
+    <Fact>
     Public Sub Operator_is_saved_as_five_digits_on_close()
         If RunInChild() Then Return
         DbReset()

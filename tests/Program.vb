@@ -42,7 +42,9 @@ Friend Module Program
             psi.EnvironmentVariables("MONO_IOMAP") = "all"
             Using prc As Process = Process.Start(psi)
                 Dim tskOut = prc.StandardOutput.ReadToEndAsync()
-                Dim strErr As String = prc.StandardError.ReadToEnd()
+                ' Mono's X11 driver now and then warns that it could not set the X locale modifiers;
+                ' that line tells of the machine, not of the program.
+                Dim strErr As String = prc.StandardError.ReadToEnd().Replace("Could not set X locale modifiers" & vbLf, "")
                 Assert.True(prc.WaitForExit(300000), "the child did not end")
                 strOut &= strErr & tskOut.Result
                 If prc.ExitCode = 0 AndAlso strErr = "" Then Return True

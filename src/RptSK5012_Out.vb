@@ -724,6 +724,15 @@ Public Class RptSK5012_Out
             Line56.X2 = C_Line_X2
             Line57.X2 = C_Line_X2
             Line58.X2 = C_Line_X2
+            ' The footers' second figure then sums the detail lines' sales, so it takes their caption.
+            txtBUNRI_TITLE_K1_DKEI.Text = "売上"
+            txtBUNRI_TITLE_K2_DKEI.Text = "売上"
+            txtBUNRI_TITLE_K3_DKEI.Text = "売上"
+            txtBUNRI_TITLE_K4_DKEI.Text = "売上"
+            txtTENPO_TITLE_K1_DKEI.Text = "売上"
+            txtTENPO_TITLE_K2_DKEI.Text = "売上"
+            txtTENPO_TITLE_K3_DKEI.Text = "売上"
+            txtTENPO_TITLE_K4_DKEI.Text = "売上"
         End If
         '------------------------------------------------------------------
         GrpFBUNRI.Visible = True
@@ -1269,15 +1278,17 @@ Public Class RptSK5012_Out
             ' example, 450,000 / 1,800,000 × 100 = 25, printed as "25.00%".
             txtTENPO_K1_UKEI_KOUSEI.Text = Format((CDec(txtTENPO_K1_UKEI.Text) / CDec(drv.Item("K1_UKEI"))) * 100, "###0.00") & "%"
         End If
+        ' With cost display off the second figure holds sales, so, as on the detail lines, its share
+        ' is of the store's sales total.
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtTENPO_K1_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtTENPO_K1_DKEI.Text) = 0 Or CDec(drv.Item("K1_DKEI")) = 0 Then
+        ElseIf CDec(txtTENPO_K1_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K1_URI", "K1_DKEI"))) = 0 Then
             txtTENPO_K1_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtTENPO_K1_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K1_DKEI.Text) / CDec(drv.Item("K1_DKEI"))) * 100, "###0.00") & "%"
+            txtTENPO_K1_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K1_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K1_URI", "K1_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1305,10 +1316,10 @@ Public Class RptSK5012_Out
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtTENPO_K2_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtTENPO_K2_DKEI.Text) = 0 Or CDec(drv.Item("K2_DKEI")) = 0 Then
+        ElseIf CDec(txtTENPO_K2_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K2_URI", "K2_DKEI"))) = 0 Then
             txtTENPO_K2_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtTENPO_K2_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K2_DKEI.Text) / CDec(drv.Item("K2_DKEI"))) * 100, "###0.00") & "%"
+            txtTENPO_K2_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K2_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K2_URI", "K2_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1335,10 +1346,10 @@ Public Class RptSK5012_Out
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtTENPO_K3_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtTENPO_K3_DKEI.Text) = 0 Or CDec(drv.Item("K3_DKEI")) = 0 Then
+        ElseIf CDec(txtTENPO_K3_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K3_URI", "K3_DKEI"))) = 0 Then
             txtTENPO_K3_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtTENPO_K3_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K3_DKEI.Text) / CDec(drv.Item("K3_DKEI"))) * 100, "###0.00") & "%"
+            txtTENPO_K3_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K3_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K3_URI", "K3_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1365,10 +1376,10 @@ Public Class RptSK5012_Out
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtTENPO_K4_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtTENPO_K4_DKEI.Text) = 0 Or CDec(drv.Item("K4_DKEI")) = 0 Then
+        ElseIf CDec(txtTENPO_K4_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K4_URI", "K4_DKEI"))) = 0 Then
             txtTENPO_K4_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtTENPO_K4_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K4_DKEI.Text) / CDec(drv.Item("K4_DKEI"))) * 100, "###0.00") & "%"
+            txtTENPO_K4_DKEI_KOUSEI.Text = Format((CDec(txtTENPO_K4_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K4_URI", "K4_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1414,15 +1425,17 @@ Public Class RptSK5012_Out
             ' 1,200,000 gives 300,000 / 1,200,000 × 100 = 25, printed as "25.00%".
             txtBUNRI_K1_UKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K1_UKEI.Text) / CDec(drv.Item("K1_UKEI"))) * 100, "###0.00") & "%"
         End If
+        ' As in the store footer, the second figure's share is of the store's sales total when cost
+        ' display is off.
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtBUNRI_K1_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtBUNRI_K1_DKEI.Text) = 0 Or CDec(drv.Item("K1_DKEI")) = 0 Then
+        ElseIf CDec(txtBUNRI_K1_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K1_URI", "K1_DKEI"))) = 0 Then
             txtBUNRI_K1_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtBUNRI_K1_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K1_DKEI.Text) / CDec(drv.Item("K1_DKEI"))) * 100, "###0.00") & "%"
+            txtBUNRI_K1_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K1_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K1_URI", "K1_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1450,10 +1463,10 @@ Public Class RptSK5012_Out
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtBUNRI_K2_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtBUNRI_K2_DKEI.Text) = 0 Or CDec(drv.Item("K2_DKEI")) = 0 Then
+        ElseIf CDec(txtBUNRI_K2_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K2_URI", "K2_DKEI"))) = 0 Then
             txtBUNRI_K2_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtBUNRI_K2_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K2_DKEI.Text) / CDec(drv.Item("K2_DKEI"))) * 100, "###0.00") & "%"
+            txtBUNRI_K2_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K2_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K2_URI", "K2_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1480,10 +1493,10 @@ Public Class RptSK5012_Out
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtBUNRI_K3_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtBUNRI_K3_DKEI.Text) = 0 Or CDec(drv.Item("K3_DKEI")) = 0 Then
+        ElseIf CDec(txtBUNRI_K3_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K3_URI", "K3_DKEI"))) = 0 Then
             txtBUNRI_K3_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtBUNRI_K3_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K3_DKEI.Text) / CDec(drv.Item("K3_DKEI"))) * 100, "###0.00") & "%"
+            txtBUNRI_K3_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K3_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K3_URI", "K3_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo
@@ -1510,10 +1523,10 @@ Public Class RptSK5012_Out
         drv = gdtbTenpoTotal.Rows.Find(strKEY)
         If drv Is Nothing = True Then
             txtBUNRI_K4_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
-        ElseIf CDec(txtBUNRI_K4_DKEI.Text) = 0 Or CDec(drv.Item("K4_DKEI")) = 0 Then
+        ElseIf CDec(txtBUNRI_K4_DKEI.Text) = 0 Or CDec(drv.Item(If(gintIni下代表示 = 0, "K4_URI", "K4_DKEI"))) = 0 Then
             txtBUNRI_K4_DKEI_KOUSEI.Text = Format(0, "###0.00") & "%"
         Else
-            txtBUNRI_K4_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K4_DKEI.Text) / CDec(drv.Item("K4_DKEI"))) * 100, "###0.00") & "%"
+            txtBUNRI_K4_DKEI_KOUSEI.Text = Format((CDec(txtBUNRI_K4_DKEI.Text) / CDec(drv.Item(If(gintIni下代表示 = 0, "K4_URI", "K4_DKEI")))) * 100, "###0.00") & "%"
         End If
         strKEY(0) = mintGrup
         strKEY(1) = mintTenpo

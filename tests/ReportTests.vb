@@ -40,6 +40,26 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub F7_with_cost_display_off_gives_footer_sales_shares_of_the_store_sales()
+        If RunInChild() Then Return
+        CsvTests.subRows()
+        IO.File.Delete(mstrPdf)
+        clsCommDB.mclsCommDB.mstrTest_File_Name = "test.pdf"
+        SetSetting("Xml下代表示", "0")
+        Start(Sub(frm)
+                  CsvTests.subRange(frm, 101)
+                  Press(frm, 7)
+              End Sub)
+        SetSetting("Xml下代表示", "1")
+        Dim strPage As String = fncPdfText(mstrPdf)(0)
+        ' The detail line's share and the category and store footers' sales, caption and share.
+        Assert.Contains("売価在庫 0 0.00% 売上 2,000 80.00%", strPage)
+        Assert.Contains("衣料 売価在庫 10,000 100.00% 売価在庫 0 0.00% 売価在庫 0 0.00% 売価在庫 0 0.00% 売上 2,500 100.00%", strPage)
+        Assert.Contains("梅田店 売価在庫 10,000 100.00% 売価在庫 0 0.00% 売価在庫 3,000 100.00% 売価在庫 0 0.00% " &
+                        "売上 2,500 100.00% 売上 0 0.00% 売上 700 100.00%", strPage)
+    End Sub
+
+    <Fact>
     Public Sub F7_cancelled_in_the_file_dialog_shows_message_21_and_writes_nothing()
         If RunInChild() Then Return
         CsvTests.subRows()

@@ -2701,7 +2701,7 @@ Public Class mFrmSK5012
                 End If
             End If
 
-            If gudt項目Data(C_仕入先).mintFlag = 1 Then
+            If gudt項目Data(C_仕入先).mintFlag <> Nothing Then
                 If gudt項目Data(C_仕入先).mintFlag = 10 Or gudt項目Data(C_仕入先).mintFlag = 11 Then
                     '仕入先範囲(フリー)を集計条件へ
                     Call sub仕入先_範囲_To_集計()
@@ -2716,7 +2716,7 @@ Public Class mFrmSK5012
                 End If
             End If
 
-            If gudt項目Data(C_メーカー).mintFlag = 1 Then
+            If gudt項目Data(C_メーカー).mintFlag <> Nothing Then
                 If gudt項目Data(C_メーカー).mintFlag = 10 Or gudt項目Data(C_メーカー).mintFlag = 11 Then
                     'メーカー範囲(フリー)を集計条件へ
                     Call subメーカー_範囲_To_集計()

@@ -15,17 +15,24 @@ Public Class ReportTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' F7 with the given stores ticked; the PDF's pages.
+    ''' </summary>
+    Private Function fncF7(ParamArray intStore() As Integer) As String()
+        IO.File.Delete(mstrPdf)
+        clsCommDB.mclsCommDB.mstrTest_File_Name = "test.pdf"
+        Start(Sub(frm)
+                  CsvTests.subRange(frm, intStore)
+                  Press(frm, 7)
+              End Sub)
+        Return fncPdfText(mstrPdf)
+    End Function
+
     <Fact>
     Public Sub F7_writes_the_report_as_PDF()
         If RunInChild() Then Return
         CsvTests.subRows()
-        IO.File.Delete(mstrPdf)
-        clsCommDB.mclsCommDB.mstrTest_File_Name = "test.pdf"
-        Start(Sub(frm)
-                  CsvTests.subRange(frm, 101, 102, 201)
-                  Press(frm, 7)
-              End Sub)
-        Dim strPage() As String = fncPdfText(mstrPdf)
+        Dim strPage() As String = fncF7(101, 102, 201)
         Assert.Contains("頁: 1 / 6", strPage(0))
         Assert.Contains("店舗： 101 梅田店", strPage(0))
         Assert.Contains("婦人服 売価在庫 8,000 80.00% 売価在庫 0 0.00%", strPage(0))
@@ -43,15 +50,9 @@ Public Class ReportTests
     Public Sub F7_with_cost_display_off_gives_footer_sales_shares_of_the_store_sales()
         If RunInChild() Then Return
         CsvTests.subRows()
-        IO.File.Delete(mstrPdf)
-        clsCommDB.mclsCommDB.mstrTest_File_Name = "test.pdf"
         SetSetting("Xml下代表示", "0")
-        Start(Sub(frm)
-                  CsvTests.subRange(frm, 101)
-                  Press(frm, 7)
-              End Sub)
+        Dim strPage As String = fncF7(101)(0)
         SetSetting("Xml下代表示", "1")
-        Dim strPage As String = fncPdfText(mstrPdf)(0)
         ' The detail line's share and the category and store footers' sales, caption and share.
         Assert.Contains("売価在庫 0 0.00% 売上 2,000 80.00%", strPage)
         Assert.Contains("衣料 売価在庫 10,000 100.00% 売価在庫 0 0.00% 売価在庫 0 0.00% 売価在庫 0 0.00% 売上 2,500 100.00%", strPage)

@@ -1688,9 +1688,9 @@ Public Class RptSK5012_Out
                             dtbTitle.Rows.Add(Row)
                         End If
                         '-------------- 2013年物件 Add-Start ------------------------------
-                        If .gudt項目Data(intI).mintFlag = C_得意先 Or .gudt項目Data(intI).mintFlag = C_得意先 Then
-                            ' For the store, 部門, 仕入先, メーカー and 季節 items, a flag equal to C_得意先
-                            ' (10) adds a row that reads "自由選択" with no To part, in place of a
+                        If .gudt項目Data(intI).mintFlag = 10 Then
+                            ' For the store, 部門, 仕入先, メーカー and 季節 items, a flag of 10
+                            ' adds a row that reads "自由選択" with no To part, in place of a
                             ' range.
                             intJ = intJ + 1
                             Row = dtbTitle.NewRow()
@@ -1769,7 +1769,7 @@ Public Class RptSK5012_Out
                             dtbTitle.Rows.Add(Row)
                         End If
                         '-------------- 2013年物件 Add-Start ------------------------------
-                        If .gudt項目Data(intI).mintFlag = C_得意先 Or .gudt項目Data(intI).mintFlag = C_得意先 Then
+                        If .gudt項目Data(intI).mintFlag = 10 Then
                             intJ = intJ + 1
                             Row = dtbTitle.NewRow()
                             Row.Item("POSY") = .gudt項目Data(intI).mintPosY
@@ -1794,7 +1794,7 @@ Public Class RptSK5012_Out
                             dtbTitle.Rows.Add(Row)
                         End If
                         '-------------- 2013年物件 Add-Start ------------------------------
-                        If .gudt項目Data(intI).mintFlag = C_得意先 Or .gudt項目Data(intI).mintFlag = C_得意先 Then
+                        If .gudt項目Data(intI).mintFlag = 10 Then
                             intJ = intJ + 1
                             Row = dtbTitle.NewRow()
                             Row.Item("POSY") = .gudt項目Data(intI).mintPosY
@@ -1819,7 +1819,7 @@ Public Class RptSK5012_Out
                             dtbTitle.Rows.Add(Row)
                         End If
                         '-------------- 2013年物件 Add-Start ------------------------------
-                        If .gudt項目Data(intI).mintFlag = C_得意先 Or .gudt項目Data(intI).mintFlag = C_得意先 Then
+                        If .gudt項目Data(intI).mintFlag = 10 Then
                             intJ = intJ + 1
                             Row = dtbTitle.NewRow()
                             Row.Item("POSY") = .gudt項目Data(intI).mintPosY
@@ -1974,7 +1974,7 @@ Public Class RptSK5012_Out
                             dtbTitle.Rows.Add(Row)
                         End If
                         '-------------- 2013年物件 Add-Start ------------------------------
-                        If .gudt項目Data(intI).mintFlag = C_得意先 Or .gudt項目Data(intI).mintFlag = C_得意先 Then
+                        If .gudt項目Data(intI).mintFlag = 10 Then
                             intJ = intJ + 1
                             Row = dtbTitle.NewRow()
                             Row.Item("POSY") = .gudt項目Data(intI).mintPosY

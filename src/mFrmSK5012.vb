@@ -205,11 +205,6 @@ Public Class mFrmSK5012
     Private Const C_季節F As Integer = 37
     '年月日
     Private Const C_年月日F As Integer = 39
-    ''' <summary>
-    ''' Several F and T constants are also used elsewhere. C_委託T, C_レポートT, C_レポートF, C_レジF and C_季節F
-    ''' are passed as message numbers, and C_レジT is a name-table key. Renumbering them changes those
-    ''' lookups too.
-    ''' </summary>
     Private Const C_年月日２F As Integer = 41
     Private Const C_年月日３F As Integer = 43
     Private Const C_年月日４F As Integer = 45
@@ -260,19 +255,12 @@ Public Class mFrmSK5012
     Private Const C_年月日４T As Integer = 46
     Private Const C_年月日５T As Integer = 48
 
-    ''' <summary>
-    ''' C_チェック1 is also field position 1 in the check box and radio parsers.
-    ''' </summary>
     Private Const C_チェック1 As Integer = 1
     Private Const C_チェック2 As Integer = 2
 
     Private Const C_ラジオ1 As Integer = 1
     Private Const C_ラジオ2 As Integer = 2
 
-    ''' <summary>
-    ''' C_ヘッダー1 to 4 are also field positions in the header parser and choice numbers 1 to 4 in
-    ''' subCommand_処理.
-    ''' </summary>
     Private Const C_ヘッダー1 As Integer = 1
     Private Const C_ヘッダー2 As Integer = 2
     Private Const C_ヘッダー3 As Integer = 3
@@ -660,13 +648,13 @@ Public Class mFrmSK5012
                                 ' Values 1 to 6 select that choice. Zero, any other number, or
                                 ' non-numeric text selects choice 6.
                                 Select Case CInt(gudtCommandData(1).mstrConnand)
-                                    Case C_ヘッダー1
+                                    Case 1
                                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm1_Chk = True
-                                    Case C_ヘッダー2
+                                    Case 2
                                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm2_Chk = True
-                                    Case C_ヘッダー3
+                                    Case 3
                                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm3_Chk = True
-                                    Case C_ヘッダー4
+                                    Case 4
                                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm4_Chk = True
                                     Case 5
                                         .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm5_Chk = True
@@ -924,18 +912,17 @@ Public Class mFrmSK5012
     End Sub
 
     ''' <summary>
-    ''' Reads fields 1 to 30, so each header string needs at least 31 comma fields. C_ヘッダー1 to 4 are
-    ''' used here only as positions 1 to 4.
+    ''' Reads fields 1 to 30, so each header string needs at least 31 comma fields.
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
         Dim intII As Integer
 
         intII = intI
-        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm1 = strData(C_ヘッダー1)
-        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm2 = strData(C_ヘッダー2)
-        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm3 = strData(C_ヘッダー3)
-        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm4 = strData(C_ヘッダー4)
+        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intII).mstrHeaderNm4 = strData(4)
         gudt帳票ヘッダー項目Data(intII).mstrHeaderNm5 = strData(5)
         gudt帳票ヘッダー項目Data(intII).mstrHeaderNm6 = strData(6)
         gudt帳票ヘッダー項目Data(intII).mstrHeaderNm7 = strData(7)
@@ -978,8 +965,7 @@ Public Class mFrmSK5012
 
         intII = intI
 
-        ' C_チェック1 is 1 here, the position of the group flag, not a box number.
-        gudtチェックボックス項目Data(intII).mintFlag = strData(C_チェック1)
+        gudtチェックボックス項目Data(intII).mintFlag = strData(1)
         gudtチェックボックス項目Data(intII).mstrGbxNm = strData(2)
         gudtチェックボックス項目Data(intII).mintLocationX = strData(3)
         gudtチェックボックス項目Data(intII).mintLocationY = strData(4)
@@ -1024,7 +1010,7 @@ Public Class mFrmSK5012
 
         intII = intI
 
-        gudtラジオボックス項目Data(intII).mintFlag = strData(C_チェック1)
+        gudtラジオボックス項目Data(intII).mintFlag = strData(1)
         gudtラジオボックス項目Data(intII).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(intII).mintLocationX = strData(3)
         gudtラジオボックス項目Data(intII).mintLocationY = strData(4)
@@ -1110,7 +1096,7 @@ Public Class mFrmSK5012
         Dim intChk1 As Integer
         Dim dcol(1) As DataColumn
 
-        ' The key is (MAIN, SUB). Find must pass values in this order, as the CSV does with C_レジT
+        ' The key is (MAIN, SUB). Find must pass values in this order, as the CSV does with MAIN 30
         ' and the group code.
         dcol(0) = gdtbSname.Columns.Add("MAIN", GetType(Integer))
         dcol(1) = gdtbSname.Columns.Add("SUB", GetType(Long))
@@ -1143,7 +1129,7 @@ Public Class mFrmSK5012
         ' With processing store 99999 and a plain store range, focus stays where the range form
         ' put it; otherwise focus starts on the base date.
         If gintIni処理店舗 = 99999 Then
-            If gudt項目Data(C_店舗F).mintFlag = 10 Or gudt項目Data(C_店舗F).mintFlag = 11 Then
+            If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                 gFrmプリント範囲.txt日付From.Focus()
                 gFrmプリント範囲.txt日付From.SelectAll()
             End If
@@ -1291,7 +1277,7 @@ Public Class mFrmSK5012
 
         ' Same focus rule as gFrmプリント範囲_ShownGo.
         If gintIni処理店舗 = 99999 Then
-            If gudt項目Data(C_店舗F).mintFlag = 10 Or gudt項目Data(C_店舗F).mintFlag = 11 Then
+            If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                 gFrmプリント範囲.txt日付From.Focus()
                 gFrmプリント範囲.txt日付From.SelectAll()
             End If
@@ -1314,7 +1300,7 @@ Public Class mFrmSK5012
 
         '履歴処理
         With gobjCommDB
-            If .FncGET_MSG(C_委託T, C_委託T) = True Then
+            If .FncGET_MSG(26, 26) = True Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = (.mstrMsg_1)
             End If
         End With
@@ -1349,7 +1335,7 @@ Public Class mFrmSK5012
 
                     '処理終了イベント処理
                     With gobjCommDB
-                        If .FncGET_MSG(C_レポートF, C_レポートF) = True Then
+                        If .FncGET_MSG(27, 27) = True Then
                             gFrmプリント範囲.CntFP.mcntFPstrMsg = (.mstrMsg_1)
                         End If
                     End With
@@ -1579,9 +1565,9 @@ Public Class mFrmSK5012
             If CInt(row("GRUP")) <> 0 And CInt(row("GRUP")) <> 999 And CInt(row("TENPO")) = 99999 Then
                 'レジグループＣＳＶ
                 strData = strData & row("GRUP").ToString() & ","
-                dc2(0) = C_レジT
+                dc2(0) = 30
                 dc2(1) = row("GRUP")
-                ' The division name comes from gdtbSname, keyed by C_レジT and the group code. When
+                ' The division name comes from gdtbSname, keyed by MAIN 30 and the group code. When
                 ' no row matches, message 87 stands in for the name.
                 row1 = gdtbSname.Rows.Find(dc2)                 'データーテーブル参照
                 If row1 Is Nothing Then
@@ -2393,7 +2379,7 @@ Public Class mFrmSK5012
 
             Select Case e
 
-                Case 17 '設定
+                Case C_F設定
                     Dim FrmSK5012_SET As FrmSK5012_設定
                     FrmSK5012_SET = New FrmSK5012_設定
 
@@ -2441,7 +2427,7 @@ Public Class mFrmSK5012
                         If mdecRec_Cnt > 0 Then
                             '履歴処理
                             With gobjCommDB
-                                If .FncGET_MSG(C_レポートT, C_レポートT) = True Then
+                                If .FncGET_MSG(28, 28) = True Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = (.mstrMsg_1)
                                 End If
                             End With
@@ -2638,8 +2624,8 @@ Public Class mFrmSK5012
 
             ' An Integer compared with Nothing is compared with 0. Flags 10 and 11 take the
             ' selection list, and other flags take the From and To boxes.
-            If gudt項目Data(C_店舗F).mintFlag <> Nothing Then
-                If gudt項目Data(C_店舗F).mintFlag = 10 Or gudt項目Data(C_店舗F).mintFlag = 11 Then
+            If gudt項目Data(C_店舗).mintFlag <> Nothing Then
+                If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                     '店舗範囲(フリー)を集計条件へ
                     Call sub店舗_範囲_To_集計()
                 Else
@@ -3055,7 +3041,7 @@ Public Class mFrmSK5012
         If intRtn = 0 Then
             '履歴処理
             With gobjCommDB
-                If .FncGET_MSG(C_レジF, C_レジF) = True Then
+                If .FncGET_MSG(29, 29) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = (.mstrMsg_1)
                 End If
             End With
@@ -3117,7 +3103,7 @@ Public Class mFrmSK5012
             .CntFP.cntsubFP_Disp(6)
 
             With gobjCommDB
-                If .FncGET_MSG(C_季節F, C_季節F) = True Then
+                If .FncGET_MSG(37, 37) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = (.mstrMsg_1)
                 End If
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -3201,7 +3187,7 @@ Public Class mFrmSK5012
             dtvTable.Sort = strOrder
 
             For Each drvRowView In dtvTable
-                dtbTable.ImportRow(CType(drvRowView, DataRowView).Row)
+                dtbTable.ImportRow(drvRowView.Row)
             Next
 
             gdtbMain.Clear()
@@ -3243,7 +3229,7 @@ Public Class mFrmSK5012
 
         With gFrmプリント範囲
 
-            If gudt項目Data(C_店舗F).mintFlag = 1 Then
+            If gudt項目Data(C_店舗).mintFlag = 1 Then
 
                 If gintIni処理店舗 = 99999 Then
                     str店舗 = " AND A.CD BETWEEN  " & CInt(.txt店舗From.Text) & " AND " & CInt(.txt店舗To.Text)
@@ -3253,7 +3239,7 @@ Public Class mFrmSK5012
 
             Else
                 intMaxCount = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max
-                If gudt項目Data(C_店舗F).mintFlag = 10 Or gudt項目Data(C_店舗F).mintFlag = 11 Then
+                If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                     ' The list opens with 0, so it is valid even when nothing is selected. With 3
                     ' and 12 selected it reads " AND A.CD IN ( 0 ,3,12 ) ".
                     str店舗 = " AND A.CD IN ( 0 "
@@ -3301,8 +3287,8 @@ Public Class mFrmSK5012
 
         ' An Integer compared with Nothing is compared with 0. A zero flag leaves both output
         ' strings unchanged, so the caller's empty strings reach 棚管理作成.
-        If gudt項目Data(C_店舗F).mintFlag <> Nothing Then
-            If gudt項目Data(C_店舗F).mintFlag = 10 Or gudt項目Data(C_店舗F).mintFlag = 11 Then
+        If gudt項目Data(C_店舗).mintFlag <> Nothing Then
+            If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                 intMAX = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max
 
                 ' The same 0 prefix applies here. Stores 3 and 12 give " AND TENPO IN (0,3,12)",
@@ -3324,9 +3310,9 @@ Public Class mFrmSK5012
                 If gintIni処理店舗 = 99999 Then
                     ' ToTxtFlag 0 matches the From box only, and 1 uses the From to To range. Any
                     ' other value leaves strTenpoSql as the caller passed it.
-                    If gudt項目Data(C_店舗F).mintToTxtFlag = 0 Then
+                    If gudt項目Data(C_店舗).mintToTxtFlag = 0 Then
                         strTenpoSql = " AND TENPO = " & CLng(Val(gFrmプリント範囲.txt店舗From.Text))
-                    ElseIf gudt項目Data(C_店舗F).mintToTxtFlag = 1 Then
+                    ElseIf gudt項目Data(C_店舗).mintToTxtFlag = 1 Then
                         strTenpoSql = " AND TENPO BETWEEN " & CLng(Val(gFrmプリント範囲.txt店舗From.Text)) & " AND " & CLng(Val(gFrmプリント範囲.txt店舗To.Text))
                     End If
                 Else

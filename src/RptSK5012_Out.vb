@@ -797,7 +797,7 @@ Public Class RptSK5012_Out
         '---プログレスバー表示処理----------------------
         gcntFP.mcntFPintPbar(0) = mintDitailMax
     End Sub
-    Private Sub RptSK5012_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptSK5012_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         Dim intColumnMax As Integer = gdtbMain.Columns.Count
         Dim strKEY(1) As Object
         Dim obj(1) As Object

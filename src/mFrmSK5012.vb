@@ -618,6 +618,9 @@ Public Class mFrmSK5012
             ' The range form is the real screen. This form is disabled and tiny, and closing it
             ' when the dialog returns ends Application.Run.
             .ShowDialog()
+            ' Close does not dispose a modal form. Left undisposed, it is finalized at exit with the
+            ' message boxes it owns, in no set order, and a box finalized first lays it out with freed fonts.
+            .Dispose()
             ' Mono ignores Close on a disabled form, so the host is enabled just before it closes.
             Me.Enabled = True
             Me.Close()
